@@ -186,9 +186,9 @@ Public Class Form1
         SlotText_DecodedWords = 1 : SlotText_ExternalCommands = -1
         Confidence = 0.6
         SR_Words = {}
-        ' Lines are split on CR only. The LF left at the start of each following line becomes a
-        ' space and is trimmed off in ReplaceMultipleSpacesAndTrim.
-        Dim lines As String() = txt_ValidWords.Text.Split(CChar(vbCr))
+        ' The box's own Lines holds each line of the box whatever its line end (CR LF, or LF alone
+        ' as typed under Mono), so each index is the line that TextBox_SelectLine selects.
+        Dim lines As String() = txt_ValidWords.Lines
         For lineIndex As Integer = 0 To lines.Length - 1
             Dim s As String = lines(lineIndex)
             s = RemoveComments(s)

@@ -57,6 +57,14 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
+    Public Sub LinesEndedByLfAloneAreEachALine()
+        Dim f As Form1 = Start("go up" & vbLf & "cmd_slotdecodedwords 2" & vbLf & "go down")
+        Say("go down")
+        Assert.Equal("go down", ReadString(2))
+        Assert.Equal("go down", f.txt_ValidWords.SelectedText)
+    End Sub
+
+    <Fact>
     Public Sub CmdLinesSetSlotAndConfidenceAndCommentsAreCut()
         Start("cmd_slotdecodedwords = 3" & vbCrLf & "cmd_confidence 0.9" & vbCrLf & "// go up" & vbCrLf & "go up // faster")
         Say("up")
