@@ -147,6 +147,8 @@ Public Class Form1
         If _sre IsNot Nothing Then
             _sre.RecognizeAsyncCancel()
             _sre.RecognizeAsyncStop()
+            _sre.Dispose()
+            _sre = Nothing
         End If
         Try
             ' A fresh engine is built on every start, so changes to the word list and to the
@@ -329,7 +331,7 @@ Public Class Form1
             Case "stop" : If Running Then Running = False : UpdateRunStatus()
             Case Else
                 If cmd.ToLower.StartsWith("load ") Then
-                    cmd = cmd.ToLower.Replace("load ", "")
+                    cmd = cmd.ToLower.Substring(5)
                     LoadRecogFile(cmd)
                 Else
                     MessageBox.Show("Unrecognized external command """ & cmd & """" & vbCrLf & vbCrLf & "Valid External Commands are: RUN / STOP / LOAD FileName.txt", "Message from Pribevel VoiceCommands", MessageBoxButtons.OK, MessageBoxIcon.Information)

@@ -51,6 +51,7 @@ Namespace Microsoft.Speech.Recognition
     End Class
 
     Public Class SpeechRecognitionEngine
+        Implements IDisposable
         Private Shared _listening As SpeechRecognitionEngine
         Private Shared _microphone As Thread
         Private ReadOnly _grammars As New List(Of Grammar)
@@ -95,6 +96,11 @@ Namespace Microsoft.Speech.Recognition
         End Sub
 
         Public Sub RecognizeAsyncStop()
+            Interlocked.CompareExchange(_listening, Nothing, Me)
+        End Sub
+
+        ' Stops listening; the shared microphone stays open for the next engine.
+        Public Sub Dispose() Implements IDisposable.Dispose
             Interlocked.CompareExchange(_listening, Nothing, Me)
         End Sub
 
