@@ -20,7 +20,7 @@ Public Class Form1
         Public CmdParams As String
     End Structure
 #Region " Initialize and close form "
-    Private Sub Form1_Load1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Edit events stay off until setup finishes, so text set during loading does not count as
         ' a user edit.
         EventsAreEnabled = False
@@ -177,7 +177,7 @@ Public Class Form1
 #Region " Enhance functions "
     ' "sre_SpeechRecognized" event handler.
     Private Sub sre_SpeechRecognized(ByVal sender As Object, ByVal e As Microsoft.Speech.Recognition.SpeechRecognizedEventArgs)
-        DecodeRecognizedWorld(e.Result)
+        DecodeRecognizedWord(e.Result)
     End Sub
 #End Region
 #Region " Prepare List of Words to recognize "
@@ -276,8 +276,8 @@ Public Class Form1
         ReplaceMultipleSpacesAndTrim = (s.Trim)
     End Function
 #End Region
-#Region " Decode Recognized World "
-    Private Sub DecodeRecognizedWorld(ByVal result As Microsoft.Speech.Recognition.RecognitionResult)
+#Region " Decode Recognized Word "
+    Private Sub DecodeRecognizedWord(ByVal result As Microsoft.Speech.Recognition.RecognitionResult)
         ' Results below the threshold are ignored. The default is 0.6, and cmd_confidence can
         ' change it.
         If result.Confidence < Confidence Then Exit Sub
