@@ -203,7 +203,7 @@ Public Class Form1
             'Avoid to do the loop for all lines. 
             If s <> "" Then
                 'split line into fields
-                Dim sa As String() = s.Split(CChar(" "))
+                Dim sa As String() = s.Split(" "c)
                 If sa.Length > 0 Then
                     'Get name of cmd_ special lines.
                     If sa(0).ToLower.StartsWith("cmd_") Then
